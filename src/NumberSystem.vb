@@ -206,7 +206,7 @@ Public Class NumberSystem
                     If number(1).Length > 4 Then
                         number(1) = number(1).Substring(0, 4)
                     End If
-                    ' For a fraction of 2 to 4 digits, GetDivider returns 10 raised to that
+                    ' For a fraction of 1 to 4 digits, GetDivider returns 10 raised to that
                     ' digit count. This turns the digit string back into its value, e.g. "25"
                     ' / 100 = 0.25.
                     Dim divider As Integer = GetDivider(number(1).Length - 1)
@@ -463,7 +463,7 @@ Public Class NumberSystem
 
     Private Shared Function GetDivider(ByVal Ip As Integer) As Double
         If Ip = 0 Then
-            Return 0
+            Return 10
         ElseIf Ip = 1 Then
             Return 100
         ElseIf Ip = 2 Then

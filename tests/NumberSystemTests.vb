@@ -19,6 +19,8 @@ Public Class NumberSystemTests
     <Fact>
     Public Sub DecToHexConverter_GivesHexDigits()
         Assert.Equal("1F", NumberSystem.DecToHexConverter("31"))
+        Assert.Equal("8", NumberSystem.DecToHexConverter("8"))
+        Assert.Equal("80", NumberSystem.DecToHexConverter("128"))
     End Sub
 
     <Fact>
