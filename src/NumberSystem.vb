@@ -281,6 +281,10 @@ Public Class NumberSystem
                 End If
             End If
 
+            ' Leading zeros make the length a multiple of four, so every group of bits is whole.
+            StringChars = bin.PadLeft(Ceiling(length / 4) * 4, "0"c).ToCharArray
+            length = StringChars.Length
+
             ' The upper bound is length / 4 rounded by CInt, so some slots can stay Nothing;
             ' the output loop skips those.
             Dim numchars(CInt(length / 4)) As String
@@ -303,9 +307,8 @@ Public Class NumberSystem
 
                 outputbin += StringChars(i).ToString
 
-                ' Bits are grouped in fours from the left. An input shorter than four digits
-                ' is padded with leading zeros as one group, e.g. "101" becomes "0101", giving
-                ' 5.
+                ' Bits are grouped in fours from the left of the padded input, e.g. "10101"
+                ' becomes "0001 0101", giving 15.
                 If (count = 4 And length >= 4) Or (count = length And length < 4) Then
                     If outputbin.Length = 0 Then
                         outputbin = "0000"

@@ -27,6 +27,8 @@ Public Class NumberSystemTests
     Public Sub BinToHexConverter_GivesOneDigitPerFourBits()
         Assert.Equal("FA", NumberSystem.BinToHexConverter("11111010"))
         Assert.Equal("5", NumberSystem.BinToHexConverter("101"))
+        Assert.Equal("15", NumberSystem.BinToHexConverter("10101"))
+        Assert.Equal("100", NumberSystem.BinToHexConverter("100000000"))
     End Sub
 
     <Fact>
