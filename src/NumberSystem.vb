@@ -114,7 +114,7 @@ Public Class NumberSystem
             Dim numchars(length) As Char
 
             ' The string is reversed to put the most significant bit first. An input of "0"
-            ' produces no bits, and the function returns Nothing.
+            ' produces no bits, and the function returns "0".
             output = Nothing
             For i As Integer = 0 To length - 1
                 numchars(i) = StringChars(length - (i + 1))
@@ -126,7 +126,7 @@ Public Class NumberSystem
                                     ("String Char " & StringChars(i)).ToString.PadRight(15)))
             Next
 
-            Return output
+            Return If(output, "0")
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
@@ -189,7 +189,7 @@ Public Class NumberSystem
             If Debug = True Then Console.WriteLine("Decimal to hexadecimal conversion: ")
 
             ' The comparison converts the string to a number. An input of "0" never enters the
-            ' loop, so the function returns Nothing.
+            ' loop, so the function returns "0".
             While dec >= 1
                 ' Each pass divides by 16 in floating point and recovers the hex digit from
                 ' the fractional part. For 31, 31 / 16 = 1.9375, and 0.9375 * 16 = 15 gives
@@ -258,7 +258,7 @@ Public Class NumberSystem
                                     ("String Char " & StringChars(i)).ToString.PadRight(15)))
             Next
 
-            Return output
+            Return If(output, "0")
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try

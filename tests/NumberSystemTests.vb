@@ -9,6 +9,7 @@ Public Class NumberSystemTests
     <Fact>
     Public Sub DecToBinConverter_GroupsBitsInFoursFromTheRight()
         Assert.Equal("10 0101", NumberSystem.DecToBinConverter("37"))
+        Assert.Equal("0", NumberSystem.DecToBinConverter("0"))
     End Sub
 
     <Fact>
@@ -21,6 +22,7 @@ Public Class NumberSystemTests
         Assert.Equal("1F", NumberSystem.DecToHexConverter("31"))
         Assert.Equal("8", NumberSystem.DecToHexConverter("8"))
         Assert.Equal("80", NumberSystem.DecToHexConverter("128"))
+        Assert.Equal("0", NumberSystem.DecToHexConverter("0"))
     End Sub
 
     <Fact>
