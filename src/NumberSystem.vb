@@ -281,10 +281,6 @@ Public Class NumberSystem
                 End If
             End If
 
-            ' Leading zeros make the length a multiple of four, so every group of bits is whole.
-            StringChars = bin.PadLeft(Ceiling(length / 4) * 4, "0"c).ToCharArray
-            length = StringChars.Length
-
             ' The upper bound is length / 4 rounded by CInt, so some slots can stay Nothing;
             ' the output loop skips those.
             Dim numchars(CInt(length / 4)) As String
@@ -307,9 +303,10 @@ Public Class NumberSystem
 
                 outputbin += StringChars(i).ToString
 
-                ' Bits are grouped in fours from the left of the padded input, e.g. "10101"
-                ' becomes "0001 0101", giving 15.
-                If (count = 4 And length >= 4) Or (count = length And length < 4) Then
+                ' Bits are grouped in fours from the right end. The leading group holds the
+                ' digits left over and is padded with leading zeros, e.g. "10101" becomes
+                ' "0001" and "0101", giving 15.
+                If count = 4 Or i + 1 = length Mod 4 Then
                     If outputbin.Length = 0 Then
                         outputbin = "0000"
                     ElseIf outputbin.Length = 1 Then
