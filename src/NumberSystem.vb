@@ -45,7 +45,7 @@ Public Class NumberSystem
                 ' + 1*2 + 1*4 = 6. Each character is checked in its own pass, so one outside
                 ' 0-1 still throws before any result is returned.
                 numchars(i) = StringChars(length - (i + 1))
-                output += CInt(numchars(i).ToString) * 2 ^ i
+                output += CInt(numchars(i).ToString) * CDec(Numerics.BigInteger.Pow(2, i))
                 If Debug = True Then Console.WriteLine(String.Format("{0} {1} {2} {3}", _
                                         "BinToDec: ".PadRight(15), _
                                         ("LSB Char " & numchars(i)).ToString.PadRight(15), _
@@ -93,9 +93,10 @@ Public Class NumberSystem
                     output += "1"
                 End If
 
-                ' A space goes after every fourth bit, so after the reversal the groups are
-                ' counted from the least significant end. For example, 37 gives "10 0101".
-                If count = 4 Then
+                ' A space goes after every fourth bit that more bits follow, so after the
+                ' reversal the groups are counted from the least significant end. For example,
+                ' 37 gives "10 0101" and 15 gives "1111".
+                If count = 4 And dec > 1 Then
                     output += " "
                     count = 0
                 End If
@@ -156,7 +157,7 @@ Public Class NumberSystem
 
                 numchars(i) = StringChars(length - (i + 1))
                 ' Weights come from the right end: "1F" is 15*1 + 1*16 = 31.
-                output += GetDecNumber(numchars(i).ToString) * 16 ^ i
+                output += GetDecNumber(numchars(i).ToString) * CDec(Numerics.BigInteger.Pow(16, i))
                 If Debug = True Then Console.WriteLine(String.Format("{0} {1} {2} {3}", _
                                     "HexToDec: ".PadRight(15), _
                                     ("LSB Char " & numchars(i)).ToString.PadRight(15), _
@@ -195,10 +196,9 @@ Public Class NumberSystem
                 ' the fractional part. For 31, 31 / 16 = 1.9375, and 0.9375 * 16 = 15 gives
                 ' "F".
                 quotient = dec / 16
-                ' The fractional digits are read by splitting the Double's text on ".", so
-                ' this step depends on the current culture printing a period as the decimal
-                ' separator.
-                Dim number = quotient.ToString.Split(".")
+                ' The fractional digits are read by splitting the Double's invariant text on
+                ' ".", whatever separator the current culture prints.
+                Dim number = quotient.ToString(Globalization.CultureInfo.InvariantCulture).Split(".")
                 If number.Length = 2 Then
                     ' Any whole number divided by 16 has at most four decimal places (1/16 =
                     ' 0.0625), so keeping four digits leaves the remainder of the first
@@ -211,7 +211,7 @@ Public Class NumberSystem
                     ' / 100 = 0.25.
                     Dim divider As Integer = GetDivider(number(1).Length - 1)
                     remainder = (CDbl(number(1)) / divider) * 16
-                    Dim num = remainder.ToString.Split(".")
+                    Dim num = remainder.ToString(Globalization.CultureInfo.InvariantCulture).Split(".")
                     ' Only the integer part of the product is kept. Later passes divide a
                     ' quotient that is not whole, so their product carries leftover fraction.
                     If num.Length > 1 Then
@@ -225,7 +225,7 @@ Public Class NumberSystem
 
                 output += GetHexNumber(remainder)
 
-                If count = 4 Then
+                If count = 4 And quotient >= 1 Then
                     output += " "
                     count = 0
                 End If
@@ -275,7 +275,7 @@ Public Class NumberSystem
                 If length = 1 Then
                     If bin = "1" Then
                         Return "1"
-                    Else
+                    ElseIf bin = "0" Then
                         Return "0"
                     End If
                 End If

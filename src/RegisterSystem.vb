@@ -72,12 +72,12 @@ Public Class RegisterSystem
     ''' <returns>Converted registers</returns>
     Public Shared Function FloatToRegisters(Float As Single, Inverse As Boolean) As Integer()
 
-        ' Rejects NaN, the infinities and any value whose ToString uses exponent notation, such as
-        ' 1E+07, because the letters fail the patterns. A current culture that writes a comma as
-        ' decimal separator also fails the first pattern.
+        ' Rejects NaN and the infinities, because the letters fail the patterns. The value is
+        ' written in fixed-point invariant text, so exponent values such as 1E+20 and a current
+        ' culture that writes a comma as decimal separator pass.
         Try
             'Check input data types
-            If Regex.IsMatch(Float.ToString, "^[0-9-.]+$") = False Or Regex.IsMatch(Float.ToString, "[a-zA-Z]+") = True Then Throw New ArgumentException("Invalid data entry in float, Float must be number only.")
+            If Regex.IsMatch(Float.ToString("F", Globalization.CultureInfo.InvariantCulture), "^[0-9-.]+$") = False Or Regex.IsMatch(Float.ToString("F", Globalization.CultureInfo.InvariantCulture), "[a-zA-Z]+") = True Then Throw New ArgumentException("Invalid data entry in float, Float must be number only.")
 
             'Convert float to byte array
             Dim Bytes() As Byte = BitConverter.GetBytes(Float)
@@ -256,11 +256,10 @@ Public Class RegisterSystem
     ''' <returns>Converted registers</returns>
     Public Shared Function DoubleToRegisters(Dbl As Double, Inverse As Boolean) As Integer()
 
-        ' Same rule as FloatToRegisters: NaN, the infinities, exponent-form strings and comma
-        ' decimal separators are rejected.
+        ' Same rule as FloatToRegisters: NaN and the infinities are rejected.
         Try
             'Check input data types
-            If Regex.IsMatch(Dbl.ToString, "^[0-9-.]+$") = False Or Regex.IsMatch(Dbl.ToString, "[a-zA-Z]+") = True Then Throw New ArgumentException("Invalid data entry in float, Float must be number only.")
+            If Regex.IsMatch(Dbl.ToString("F", Globalization.CultureInfo.InvariantCulture), "^[0-9-.]+$") = False Or Regex.IsMatch(Dbl.ToString("F", Globalization.CultureInfo.InvariantCulture), "[a-zA-Z]+") = True Then Throw New ArgumentException("Invalid data entry in float, Float must be number only.")
 
             'Convert double to byte array
             Dim Bytes() As Byte = BitConverter.GetBytes(Dbl)

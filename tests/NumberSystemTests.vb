@@ -23,6 +23,7 @@ Public Class NumberSystemTests
         Assert.Equal("8", NumberSystem.DecToHexConverter("8"))
         Assert.Equal("80", NumberSystem.DecToHexConverter("128"))
         Assert.Equal("0", NumberSystem.DecToHexConverter("0"))
+        CommaCulture.Run(Sub() Assert.Equal("1F", NumberSystem.DecToHexConverter("31")))
     End Sub
 
     <Fact>

@@ -5,6 +5,8 @@ Public Class RegisterSystemTests
     Public Sub Float_ConvertsToAndFromTwoRegisters()
         Assert.Equal(1.0F, RegisterSystem.RegisterToFloat({0, 16256}, False))
         Assert.Equal({0, 16256}, RegisterSystem.FloatToRegisters(1.0F, False))
+        Assert.Equal(1.0E+20F, RegisterSystem.RegisterToFloat(RegisterSystem.FloatToRegisters(1.0E+20F, False), False))
+        CommaCulture.Run(Sub() Assert.Equal({0, 16320}, RegisterSystem.FloatToRegisters(1.5F, False)))
     End Sub
 
     <Fact>
@@ -17,6 +19,8 @@ Public Class RegisterSystemTests
     Public Sub Double_ConvertsToAndFromFourRegisters()
         Assert.Equal(1.0, RegisterSystem.RegisterToDouble({0, 0, 0, 16368}, False))
         Assert.Equal({0, 0, 0, 16368}, RegisterSystem.DoubleToRegisters(1.0, False))
+        Assert.Equal(1.0E+20, RegisterSystem.RegisterToDouble(RegisterSystem.DoubleToRegisters(1.0E+20, False), False))
+        CommaCulture.Run(Sub() Assert.Equal({0, 0, 0, 16376}, RegisterSystem.DoubleToRegisters(1.5, False)))
     End Sub
 
     <Fact>
