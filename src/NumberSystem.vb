@@ -48,9 +48,9 @@ Public Class NumberSystem
                 output += CInt(numchars(i).ToString) * CDec(Numerics.BigInteger.Pow(2, i))
                 If Debug = True Then Console.WriteLine(String.Format("{0} {1} {2} {3}", _
                                         "BinToDec: ".PadRight(15), _
-                                        ("LSB Char " & numchars(i)).ToString.PadRight(15), _
-                                        ("String Char " & StringChars(i)).ToString.PadRight(15), _
-                                        ("Total " & output).ToString.PadRight(15)))
+                                        ("LSB Char " & numchars(i)).PadRight(15), _
+                                        ("String Char " & StringChars(i)).PadRight(15), _
+                                        ("Total " & output).PadRight(15)))
             Next
 
             Return output
@@ -71,8 +71,8 @@ Public Class NumberSystem
             End If
 
             ' Only the ASCII digits 0-9 pass; signs, spaces and decimal points are rejected.
-            If Regex.IsMatch(dec.ToString, "^[0-9]+$") = False Or _
-                Regex.IsMatch(dec.ToString, "[a-zA-Z]+") = True Then
+            If Regex.IsMatch(dec, "^[0-9]+$") = False Or _
+                Regex.IsMatch(dec, "[a-zA-Z]+") = True Then
 
                 Throw New ArgumentException("Regex evaluation failed due to non numeric data.")
             End If
@@ -106,8 +106,8 @@ Public Class NumberSystem
 
                 If Debug = True Then Console.WriteLine(String.Format("{0} {1} {2}", _
                                         "DecToBin: ".PadRight(15), _
-                                        ("Dec \=2 " & dec).ToString.PadRight(15), _
-                                        ("String Bin " & output).ToString.PadRight(15)))
+                                        ("Dec \=2 " & dec).PadRight(15), _
+                                        ("String Bin " & output).PadRight(15)))
             End While
 
             Dim StringChars() = output.ToCharArray
@@ -123,8 +123,8 @@ Public Class NumberSystem
 
                 If Debug = True Then Console.WriteLine(String.Format("{0} {1} {2}", _
                                     "DecToBin: ".PadRight(15), _
-                                    ("LSB Char " & numchars(i)).ToString.PadRight(15), _
-                                    ("String Char " & StringChars(i)).ToString.PadRight(15)))
+                                    ("LSB Char " & numchars(i)).PadRight(15), _
+                                    ("String Char " & StringChars(i)).PadRight(15)))
             Next
 
             Return If(output, "0")
@@ -160,9 +160,9 @@ Public Class NumberSystem
                 output += GetDecNumber(numchars(i).ToString) * CDec(Numerics.BigInteger.Pow(16, i))
                 If Debug = True Then Console.WriteLine(String.Format("{0} {1} {2} {3}", _
                                     "HexToDec: ".PadRight(15), _
-                                    ("LSB Char " & numchars(i)).ToString.PadRight(15), _
-                                    ("String Char " & StringChars(i)).ToString.PadRight(15), _
-                                    ("Total " & output).ToString.PadRight(15)))
+                                    ("LSB Char " & numchars(i)).PadRight(15), _
+                                    ("String Char " & StringChars(i)).PadRight(15), _
+                                    ("Total " & output).PadRight(15)))
             Next
 
             Return output
@@ -177,8 +177,8 @@ Public Class NumberSystem
                 Throw New ArgumentException("Input data string cannot be empty.")
             End If
 
-            If Regex.IsMatch(dec.ToString, "^[0-9]+$") = False Or _
-                Regex.IsMatch(dec.ToString, "[a-zA-Z]+") = True Then
+            If Regex.IsMatch(dec, "^[0-9]+$") = False Or _
+                Regex.IsMatch(dec, "[a-zA-Z]+") = True Then
 
                 Throw New ArgumentException("Regex evaluation failed due to non numeric data.")
             End If
@@ -238,9 +238,9 @@ Public Class NumberSystem
 
                 If Debug = True Then Console.WriteLine(String.Format("{0} {1} {2} {3}", _
                                     "DecToHex: ".PadRight(15), _
-                                    ("Quotient " & quotient).ToString.PadRight(15), _
-                                    ("Remainder " & remainder).ToString.PadRight(15), _
-                                    ("String Hex " & output).ToString.PadRight(15)))
+                                    ("Quotient " & quotient).PadRight(15), _
+                                    ("Remainder " & remainder).PadRight(15), _
+                                    ("String Hex " & output).PadRight(15)))
             End While
 
             Dim StringChars() = output.ToCharArray
@@ -254,8 +254,8 @@ Public Class NumberSystem
 
                 If Debug = True Then Console.WriteLine(String.Format("{0} {1} {2}", _
                                     "DecToHex: ".PadRight(15), _
-                                    ("LSB Char " & numchars(i)).ToString.PadRight(15), _
-                                    ("String Char " & StringChars(i)).ToString.PadRight(15)))
+                                    ("LSB Char " & numchars(i)).PadRight(15), _
+                                    ("String Char " & StringChars(i)).PadRight(15)))
             Next
 
             Return If(output, "0")
@@ -333,8 +333,8 @@ Public Class NumberSystem
                     outputbin += GetHexNumber(CInt(numchars(i)))
                     If Debug = True Then Console.WriteLine(String.Format("{0} {1} {2}", _
                                         "BinToHex: ".PadRight(15), _
-                                        ("Int Char " & numchars(i)).ToString.PadRight(15), _
-                                        ("Hex Char " & outputbin).ToString.PadRight(15)))
+                                        ("Int Char " & numchars(i)).PadRight(15), _
+                                        ("Hex Char " & outputbin).PadRight(15)))
                 End If
             Next
 
@@ -371,8 +371,8 @@ Public Class NumberSystem
 
                 If Debug = True Then Console.WriteLine(String.Format("{0} {1} {2}", _
                                         "BinToHex: ".PadRight(15), _
-                                        ("Hex Char " & StringChars(i)).ToString.PadRight(15), _
-                                        ("String Bin " & output).ToString.PadRight(15)))
+                                        ("Hex Char " & StringChars(i)).PadRight(15), _
+                                        ("String Bin " & output).PadRight(15)))
             Next
 
             Return output

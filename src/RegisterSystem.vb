@@ -48,8 +48,8 @@ Public Class RegisterSystem
             'Debug
             If Debug Then
                 Console.WriteLine("Registers to float conversion: ")
-                Console.WriteLine(String.Format("{0} {1} {2}", "High Register".PadRight(25), ("Data " & Reg(1)).ToString.PadRight(15), ("Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString).ToString.PadRight(0)))
-                Console.WriteLine(String.Format("{0} {1} {2}", "Low Register".PadRight(25), ("Data " & Reg(0)).ToString.PadRight(15), ("Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString).ToString.PadRight(0)))
+                Console.WriteLine(String.Format("{0} {1} {2}", "High Register".PadRight(25), ("Data " & Reg(1)).PadRight(15), ("Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString)))
+                Console.WriteLine(String.Format("{0} {1} {2}", "Low Register".PadRight(25), ("Data " & Reg(0)).PadRight(15), ("Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString)))
             End If
 
             'Output
@@ -88,7 +88,7 @@ Public Class RegisterSystem
             'Debug
             If Debug Then
                 Console.WriteLine("Float to registers conversion: ")
-                Console.WriteLine(String.Format("{0} {1} {2} {3}", "Float (Single)".PadRight(25), ("Data " & Float).ToString.PadRight(15), ("High Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString & "-" & Byte_VarHiReg(2).ToString & "-" & Byte_VarHiReg(3).ToString).ToString.PadRight(15), ("Low Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString & "-" & Byte_VarLoReg(2).ToString & "-" & Byte_VarLoReg(3).ToString).ToString.PadRight(0)))
+                Console.WriteLine(String.Format("{0} {1} {2} {3}", "Float (Single)".PadRight(25), ("Data " & Float).PadRight(15), ("High Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString & "-" & Byte_VarHiReg(2).ToString & "-" & Byte_VarHiReg(3).ToString).PadRight(15), ("Low Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString & "-" & Byte_VarLoReg(2).ToString & "-" & Byte_VarLoReg(3).ToString)))
             End If
 
             'Output
@@ -140,8 +140,8 @@ Public Class RegisterSystem
             'Debug
             If Debug Then
                 Console.WriteLine("Registers to Int32 conversion: ")
-                Console.WriteLine(String.Format("{0} {1} {2}", "High Register".PadRight(25), ("Data " & Reg(1)).ToString.PadRight(15), ("Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString).ToString.PadRight(0)))
-                Console.WriteLine(String.Format("{0} {1} {2}", "Low Register".PadRight(25), ("Data " & Reg(0)).ToString.PadRight(15), ("Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString).ToString.PadRight(0)))
+                Console.WriteLine(String.Format("{0} {1} {2}", "High Register".PadRight(25), ("Data " & Reg(1)).PadRight(15), ("Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString)))
+                Console.WriteLine(String.Format("{0} {1} {2}", "Low Register".PadRight(25), ("Data " & Reg(0)).PadRight(15), ("Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString)))
             End If
 
             'Output
@@ -175,7 +175,7 @@ Public Class RegisterSystem
             'Debug
             If Debug Then
                 Console.WriteLine("Int32 to registers conversion: ")
-                Console.WriteLine(String.Format("{0} {1} {2} {3}", "Int32".PadRight(25), ("Data " & Int).ToString.PadRight(15), ("High Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString & "-" & Byte_VarHiReg(2).ToString & "-" & Byte_VarHiReg(3).ToString).ToString.PadRight(15), ("Low Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString & "-" & Byte_VarLoReg(2).ToString & "-" & Byte_VarLoReg(3).ToString).ToString.PadRight(0)))
+                Console.WriteLine(String.Format("{0} {1} {2} {3}", "Int32".PadRight(25), ("Data " & Int).PadRight(15), ("High Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString & "-" & Byte_VarHiReg(2).ToString & "-" & Byte_VarHiReg(3).ToString).PadRight(15), ("Low Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString & "-" & Byte_VarLoReg(2).ToString & "-" & Byte_VarLoReg(3).ToString)))
             End If
 
             'Output
@@ -232,10 +232,10 @@ Public Class RegisterSystem
             'Debug
             If Debug Then
                 Console.WriteLine("Registers to double conversion: ")
-                Console.WriteLine(String.Format("{0} {1} {2}", "High Register".PadRight(25), ("Data " & Reg(3)).ToString.PadRight(15), ("Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString).ToString.PadRight(0)))
-                Console.WriteLine(String.Format("{0} {1} {2}", "High Low Register".PadRight(25), ("Data " & Reg(2)).ToString.PadRight(15), ("Bytes " & Byte_VarHiLoReg(0).ToString & "-" & Byte_VarHiLoReg(1).ToString).ToString.PadRight(0)))
-                Console.WriteLine(String.Format("{0} {1} {2}", "Low High Register".PadRight(25), ("Data " & Reg(1)).ToString.PadRight(15), ("Bytes " & Byte_VarLoHiReg(0).ToString & "-" & Byte_VarLoHiReg(1).ToString).ToString.PadRight(0)))
-                Console.WriteLine(String.Format("{0} {1} {2}", "Low Register".PadRight(25), ("Data " & Reg(0)).ToString.PadRight(15), ("Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString).ToString.PadRight(0)))
+                Console.WriteLine(String.Format("{0} {1} {2}", "High Register".PadRight(25), ("Data " & Reg(3)).PadRight(15), ("Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString)))
+                Console.WriteLine(String.Format("{0} {1} {2}", "High Low Register".PadRight(25), ("Data " & Reg(2)).PadRight(15), ("Bytes " & Byte_VarHiLoReg(0).ToString & "-" & Byte_VarHiLoReg(1).ToString)))
+                Console.WriteLine(String.Format("{0} {1} {2}", "Low High Register".PadRight(25), ("Data " & Reg(1)).PadRight(15), ("Bytes " & Byte_VarLoHiReg(0).ToString & "-" & Byte_VarLoHiReg(1).ToString)))
+                Console.WriteLine(String.Format("{0} {1} {2}", "Low Register".PadRight(25), ("Data " & Reg(0)).PadRight(15), ("Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString)))
             End If
 
             'Output
@@ -272,7 +272,7 @@ Public Class RegisterSystem
             'Debug
             If Debug Then
                 Console.WriteLine("Float to registers conversion: ")
-                Console.WriteLine(String.Format("{0} {1} {2} {3} {4} {5}", "Double".PadRight(15), ("Data " & Dbl).ToString.PadRight(25), ("High Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString & "-" & Byte_VarHiReg(2).ToString & "-" & Byte_VarHiReg(3).ToString).ToString.PadRight(15), ("High Low Bytes " & Byte_VarHiLoReg(0).ToString & "-" & Byte_VarHiLoReg(1).ToString & "-" & Byte_VarHiLoReg(2).ToString & "-" & Byte_VarHiLoReg(3).ToString).ToString.PadRight(15), ("Low High Bytes " & Byte_VarLoHiReg(0).ToString & "-" & Byte_VarLoHiReg(1).ToString & "-" & Byte_VarLoHiReg(2).ToString & "-" & Byte_VarLoHiReg(3).ToString).ToString.PadRight(15), ("Low Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString & "-" & Byte_VarLoReg(2).ToString & "-" & Byte_VarLoReg(3).ToString).ToString.PadRight(0)))
+                Console.WriteLine(String.Format("{0} {1} {2} {3} {4} {5}", "Double".PadRight(15), ("Data " & Dbl).PadRight(25), ("High Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString & "-" & Byte_VarHiReg(2).ToString & "-" & Byte_VarHiReg(3).ToString).PadRight(15), ("High Low Bytes " & Byte_VarHiLoReg(0).ToString & "-" & Byte_VarHiLoReg(1).ToString & "-" & Byte_VarHiLoReg(2).ToString & "-" & Byte_VarHiLoReg(3).ToString).PadRight(15), ("Low High Bytes " & Byte_VarLoHiReg(0).ToString & "-" & Byte_VarLoHiReg(1).ToString & "-" & Byte_VarLoHiReg(2).ToString & "-" & Byte_VarLoHiReg(3).ToString).PadRight(15), ("Low Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString & "-" & Byte_VarLoReg(2).ToString & "-" & Byte_VarLoReg(3).ToString)))
             End If
 
             'Output
@@ -324,10 +324,10 @@ Public Class RegisterSystem
             'Debug
             If Debug Then
                 Console.WriteLine("Registers to Int64 (Long) conversion: ")
-                Console.WriteLine(String.Format("{0} {1} {2}", "High Register".PadRight(25), ("Data " & Reg(3)).ToString.PadRight(15), ("Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString).ToString.PadRight(0)))
-                Console.WriteLine(String.Format("{0} {1} {2}", "High Low Register".PadRight(25), ("Data " & Reg(2)).ToString.PadRight(15), ("Bytes " & Byte_VarHiLoReg(0).ToString & "-" & Byte_VarHiLoReg(1).ToString).ToString.PadRight(0)))
-                Console.WriteLine(String.Format("{0} {1} {2}", "Low High Register".PadRight(25), ("Data " & Reg(1)).ToString.PadRight(15), ("Bytes " & Byte_VarLoHiReg(0).ToString & "-" & Byte_VarLoHiReg(1).ToString).ToString.PadRight(0)))
-                Console.WriteLine(String.Format("{0} {1} {2}", "Low Register".PadRight(25), ("Data " & Reg(0)).ToString.PadRight(15), ("Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString).ToString.PadRight(0)))
+                Console.WriteLine(String.Format("{0} {1} {2}", "High Register".PadRight(25), ("Data " & Reg(3)).PadRight(15), ("Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString)))
+                Console.WriteLine(String.Format("{0} {1} {2}", "High Low Register".PadRight(25), ("Data " & Reg(2)).PadRight(15), ("Bytes " & Byte_VarHiLoReg(0).ToString & "-" & Byte_VarHiLoReg(1).ToString)))
+                Console.WriteLine(String.Format("{0} {1} {2}", "Low High Register".PadRight(25), ("Data " & Reg(1)).PadRight(15), ("Bytes " & Byte_VarLoHiReg(0).ToString & "-" & Byte_VarLoHiReg(1).ToString)))
+                Console.WriteLine(String.Format("{0} {1} {2}", "Low Register".PadRight(25), ("Data " & Reg(0)).PadRight(15), ("Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString)))
             End If
 
             'Output
@@ -363,7 +363,7 @@ Public Class RegisterSystem
             'Debug
             If Debug Then
                 Console.WriteLine("Int64 (Long) to registers conversion: ")
-                Console.WriteLine(String.Format("{0} {1} {2} {3} {4} {5}", "Int32".PadRight(25), ("Data " & Int).ToString.PadRight(15), ("High Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString & "-" & Byte_VarHiReg(2).ToString & "-" & Byte_VarHiReg(3).ToString).ToString.PadRight(15), ("High Low Bytes " & Byte_VarHiLoReg(0).ToString & "-" & Byte_VarHiLoReg(1).ToString & "-" & Byte_VarHiLoReg(2).ToString & "-" & Byte_VarHiLoReg(3).ToString).ToString.PadRight(15), ("Low High Bytes " & Byte_VarLoHiReg(0).ToString & "-" & Byte_VarLoHiReg(1).ToString & "-" & Byte_VarLoHiReg(2).ToString & "-" & Byte_VarLoHiReg(3).ToString).ToString.PadRight(15), ("Low Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString & "-" & Byte_VarLoReg(2).ToString & "-" & Byte_VarLoReg(3).ToString).ToString.PadRight(0)))
+                Console.WriteLine(String.Format("{0} {1} {2} {3} {4} {5}", "Int32".PadRight(25), ("Data " & Int).PadRight(15), ("High Bytes " & Byte_VarHiReg(0).ToString & "-" & Byte_VarHiReg(1).ToString & "-" & Byte_VarHiReg(2).ToString & "-" & Byte_VarHiReg(3).ToString).PadRight(15), ("High Low Bytes " & Byte_VarHiLoReg(0).ToString & "-" & Byte_VarHiLoReg(1).ToString & "-" & Byte_VarHiLoReg(2).ToString & "-" & Byte_VarHiLoReg(3).ToString).PadRight(15), ("Low High Bytes " & Byte_VarLoHiReg(0).ToString & "-" & Byte_VarLoHiReg(1).ToString & "-" & Byte_VarLoHiReg(2).ToString & "-" & Byte_VarLoHiReg(3).ToString).PadRight(15), ("Low Bytes " & Byte_VarLoReg(0).ToString & "-" & Byte_VarLoReg(1).ToString & "-" & Byte_VarLoReg(2).ToString & "-" & Byte_VarLoReg(3).ToString)))
             End If
 
             'Output
